@@ -52,7 +52,7 @@ Public Class FrmH0591MTA_変更
     End Sub
 
     Private Sub btn保存_Click(sender As Object, e As EventArgs) Handles btn保存.Click
-        Dim objXml As Object = mXml画面定義
+        Dim objXml As ValueType = mXml画面定義
         For Each row As DataGridViewRow In dgv定義.Rows
             Dim fi As FieldInfo = GetType(mFrmH0591MTA.XmlData).GetField(CStr(row.Cells(0).Value))
             Dim lstParts As List(Of String) = Split(CStr(fi.GetValue(objXml)), ",").ToList()

@@ -54,9 +54,9 @@ Namespace clsMASTER
             Return strField.Substring(intPrefix)
         End Function
 
-        ''' <summary>A record filled from the row, member by member.</summary>
-        Protected Shared Function FncRecord(Of T)(ByVal row As DataRow) As T
-            Dim objRec As Object = Activator.CreateInstance(GetType(T))
+        ''' <summary>A record filled from the row, member by member (held as ValueType so SetValue changes this box, not a copy).</summary>
+        Protected Shared Function FncRecord(Of T As Structure)(ByVal row As DataRow) As T
+            Dim objRec As ValueType = New T
             For Each fi As FieldInfo In GetType(T).GetFields()
                 Dim strCol As String = FncColumn(fi.Name, 4)
                 If row.Table.Columns.Contains(strCol) AndAlso Not IsDBNull(row(strCol)) Then
