@@ -350,8 +350,10 @@ MsgLoop:
         CntFP.Refresh()
 
         If Fnc実行処理_Main = True Then
-            ' Commit happens only when every step succeeded.
+            ' Commit happens only when every step succeeded; otherwise nothing is kept.
             mtrnOracle.Commit()
+        Else
+            mtrnOracle.Rollback()
         End If
 
         If Fnc実行処理_Main = True Then
@@ -374,14 +376,13 @@ MsgLoop:
         End If
 
         If Fnc実行処理_Main = True Then
-            ' In auto-run mode no message box is shown and the form closes itself, on success as
-            ' well as on failure.
+            ' In auto-run mode no message box is shown; the Shown handler that runs it logs the
+            ' end and closes the form, on success as well as on failure.
             If gblnAutoRun = False Then
                 MsgBox("実行処理を終了しました。")
                 gobjCommDB.psbログ出力("実行処理を終了しました。")
             Else
                 gobjCommDB.psbログ出力("実行処理を終了しました。")
-                Call Me.Close()
             End If
         Else
             If gblnAutoRun = False Then
@@ -389,7 +390,6 @@ MsgLoop:
                 gobjCommDB.psbログ出力("実行中にエラーが発生しました。")
             Else
                 gobjCommDB.psbログ出力("実行中にエラーが発生しました。")
-                Call Me.Close()
             End If
         End If
 

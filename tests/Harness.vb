@@ -3,9 +3,12 @@
 ' thread, and timers that answer the modal dialogs a key press opens.
 Imports System.Runtime.ExceptionServices
 Imports System.Threading
+Imports System.Diagnostics
 Imports System.Xml.Serialization
 Imports H0591MTA
 Imports Oracle.DataAccess.Client
+
+Public Delegate Sub DefinitionEdit(ByRef d As mFrmH0591MTA.XmlData)
 
 Public Module Harness
     Public ReadOnly AppDir As String = AppDomain.CurrentDomain.BaseDirectory
@@ -33,7 +36,7 @@ Public Module Harness
     ''' work folders (definition may change it) and a new database with the seed and strSQL.
     ''' </summary>
     Public Sub Prepare(Optional settings As Action(Of cls共通処理.XmlSystem) = Nothing,
-                       Optional definition As Action(Of mFrmH0591MTA.XmlData) = Nothing,
+                       Optional definition As DefinitionEdit = Nothing,
                        Optional strSQL() As String = Nothing)
         If Directory.Exists(WorkDir) Then Directory.Delete(WorkDir, True)
         For Each strDir In {ReadDir, OkDir, NgDir, CsvDir, PdfDir, LogDir}
@@ -105,6 +108,19 @@ Public Module Harness
         Return String.Concat(Directory.GetFiles(LogDir).Select(Function(f) File.ReadAllText(f)))
     End Function
 #End Region
+
+    ''' <summary>Runs the program itself with strArgs as a user would and gives its exit code; it must end by itself.</summary>
+    Public Function RunProgram(ByVal strArgs As String) As Integer
+        Dim info As New ProcessStartInfo("mono", """" & Path.Combine(AppDir, "H0591MTA.exe") & """ " & strArgs) With {.UseShellExecute = False, .WorkingDirectory = WorkDir}
+        info.EnvironmentVariables("MONO_IOMAP") = "all"
+        Using prc As Process = Process.Start(info)
+            If Not prc.WaitForExit(60000) Then
+                prc.Kill()
+                Throw New TimeoutException("the program did not end by itself")
+            End If
+            Return prc.ExitCode
+        End Using
+    End Function
 
 #Region "AppDomain"
     ''' <summary>Runs scenario in a new AppDomain and fails with what failed there.</summary>
@@ -207,10 +223,17 @@ Public Module Harness
 
     ''' <summary>Answers the next file dialog with strFile, or cancels it when strFile is Nothing.</summary>
     Public Sub AnswerFileDialog(ByVal strFile As String)
-        Answer(Function(f) f.GetType().FullName.Contains("FileDialog"),
+        Const PRIVATE_FIELD = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Answer(Function(f) f.GetType().Name = "DialogForm",
                Sub(f)
-                   Dim dlg = f.GetType().GetField("owner", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                   Throw New Exception(String.Join(",", f.GetType().GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Select(Function(x) x.Name & ":" & x.FieldType.Name)))
+                   Dim dlg As Object = f.GetType().GetField("owner", PRIVATE_FIELD).GetValue(f)
+                   Dim field = Function(strName As String) GetType(FileDialog).GetField(strName, PRIVATE_FIELD).GetValue(dlg)
+                   If strFile Is Nothing Then
+                       DirectCast(field("cancelButton"), Button).PerformClick()
+                   Else
+                       DirectCast(field("fileNameComboBox"), ComboBox).Text = strFile
+                       DirectCast(field("openSaveButton"), Button).PerformClick()
+                   End If
                End Sub)
     End Sub
 

@@ -55,4 +55,41 @@ Public Class ImportTests
         Assert.StartsWith("未処理エラー,3,", File.ReadAllLines(NgFile).Single())
     End Sub
 
+    <Fact>
+    Public Sub F11_ChosenFileIsShownAndRead()
+        InDomain(AddressOf F11Scenario)
+    End Sub
+
+    Private Shared Sub F11Scenario()
+        Prepare()
+        Dim strOther As String = Path.Combine(CsvDir, "OTHER.CSV")
+        File.WriteAllLines(strOther, {CSV_HEAD, GOOD_LINE}, New Text.UTF8Encoding(False))
+        RunMain(Sub(frm)
+                    AnswerFileDialog(Nothing)
+                    Key(frm, 11)
+                    Assert.Equal(ReadFile, frm.txtRead_File.Text.Replace("\", "/"))
+
+                    AnswerFileDialog(strOther)
+                    Key(frm, 11)
+                    Assert.Equal(strOther, frm.txtRead_File.Text)
+                    Key(frm, 10)
+                    Assert.Equal("1", frm.lblOK_Co.Text)
+                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub UnattendedRun_ReadsExecutesAndEnds()
+        Prepare()
+        WriteCsv(GOOD_LINE)
+        Assert.Equal(0, RunProgram("1"))
+        Assert.Equal(1, Query("SELECT * FROM URTZM").Rows.Count)
+        Assert.False(File.Exists(ReadFile))
+        Assert.Contains("自動実行開始しました。", LogText())
+        Assert.Contains("自動実行終了しました。", LogText())
+
+        Assert.Equal(0, RunProgram("1"))
+        Assert.Contains("処理対象はありませんでした。", LogText())
+        Assert.Contains("読込処理失敗しました。", LogText())
+    End Sub
+
 End Class
