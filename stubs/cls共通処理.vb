@@ -84,17 +84,19 @@ Namespace cls共通処理
                 Using reader As New StreamReader(FncSettingsFile, Shift_JIS)
                     Xml初期設定 = CType(New XmlSerializer(GetType(XmlSystem)).Deserialize(reader), XmlSystem)
                 End Using
+                psbログ出力("開始しました。")
                 Return True
             Catch ex As Exception
                 Return False
             End Try
         End Function
 
-        ''' <summary>Writes Xml初期設定 back to system.xml.</summary>
+        ''' <summary>Writes Xml初期設定 back to system.xml and logs the end.</summary>
         Public Sub psb共通終了()
             Using writer As New StreamWriter(FncSettingsFile, False, Shift_JIS)
                 Call New XmlSerializer(GetType(XmlSystem)).Serialize(writer, Xml初期設定)
             End Using
+            psbログ出力("終了しました。")
         End Sub
 
         Public Function pfcDBOpen() As Boolean
