@@ -55,7 +55,7 @@ Namespace clsMASTER
         End Function
 
         ''' <summary>A record filled from the row, member by member (held as ValueType so SetValue changes this box, not a copy).</summary>
-        Protected Shared Function FncRecord(Of T As Structure)(ByVal row As DataRow) As T
+        Private Shared Function FncRecord(Of T As Structure)(ByVal row As DataRow) As T
             Dim objRec As ValueType = New T
             For Each fi As FieldInfo In GetType(T).GetFields()
                 Dim strCol As String = FncColumn(fi.Name, 4)
@@ -64,6 +64,14 @@ Namespace clsMASTER
                 End If
             Next
             Return DirectCast(objRec, T)
+        End Function
+
+        ''' <summary>Reads the first row of strSQL into udtRec; False when there is none.</summary>
+        Protected Function FncRead(Of T As Structure)(ByRef udtRec As T, ByVal strSQL As String, ByVal ParamArray objParams() As Object) As Boolean
+            Dim dtb = FncTable(strSQL, objParams)
+            If dtb.Rows.Count = 0 Then Return False
+            udtRec = FncRecord(Of T)(dtb.Rows(0))
+            Return True
         End Function
 
         Private Function FncArrays(ByVal strPrefix As String) As IEnumerable(Of FieldInfo)
@@ -233,11 +241,8 @@ Namespace clsSNAME
         ''' <summary>Reads the name mudtSNAME(0) keys (company, main, sub) into it.</summary>
         Public Function fncその他名_get() As Boolean
             With mudtSNAME(0)
-                Dim dtb = FncTable("SELECT * FROM SNAME WHERE KAISYA = :KAISYA AND MAIN = :MAIN AND SUB = :SUB", "KAISYA", .mintKAISYA, "MAIN", .mintMAIN, "SUB", .mlngSUB)
-                If dtb.Rows.Count = 0 Then Return False
-                mudtSNAME(0) = FncRecord(Of udtSNAME)(dtb.Rows(0))
+                Return FncRead(mudtSNAME(0), "SELECT * FROM SNAME WHERE KAISYA = :KAISYA AND MAIN = :MAIN AND SUB = :SUB", "KAISYA", .mintKAISYA, "MAIN", .mintMAIN, "SUB", .mlngSUB)
             End With
-            Return True
         End Function
     End Class
 End Namespace
@@ -259,10 +264,7 @@ Namespace clsSYSTM
         End Sub
 
         Public Function fncシステム_get() As Boolean
-            Dim dtb = FncTable("SELECT * FROM SYSTM WHERE KAISYA = :KAISYA", "KAISYA", mudtSYSTM(0).mintKAISYA)
-            If dtb.Rows.Count = 0 Then Return False
-            mudtSYSTM(0) = FncRecord(Of udtSYSTM)(dtb.Rows(0))
-            Return True
+            Return FncRead(mudtSYSTM(0), "SELECT * FROM SYSTM WHERE KAISYA = :KAISYA", "KAISYA", mudtSYSTM(0).mintKAISYA)
         End Function
     End Class
 End Namespace
@@ -292,10 +294,7 @@ Namespace clsBUMON
         End Sub
 
         Public Function fnc部門_get() As Boolean
-            Dim dtb = FncTable("SELECT * FROM BUMON WHERE KAISYA = :KAISYA AND CD = :CD", "KAISYA", mudtBUMON(0).mintKAISYA, "CD", mudtBUMON(0).mintCD)
-            If dtb.Rows.Count = 0 Then Return False
-            mudtBUMON(0) = FncRecord(Of udtBUMON)(dtb.Rows(0))
-            Return True
+            Return FncRead(mudtBUMON(0), "SELECT * FROM BUMON WHERE KAISYA = :KAISYA AND CD = :CD", "KAISYA", mudtBUMON(0).mintKAISYA, "CD", mudtBUMON(0).mintCD)
         End Function
     End Class
 End Namespace
@@ -343,11 +342,8 @@ Namespace clsSYOHN
         ''' <summary>Reads the product mudtSYOHN(0) keys (company, store, JAN) into it.</summary>
         Public Function fnc商品_get() As Boolean
             With mudtSYOHN(0)
-                Dim dtb = FncTable("SELECT * FROM SYOHN WHERE KAISYA = :KAISYA AND TENPO = :TENPO AND CD = :CD", "KAISYA", .mintKAISYA, "TENPO", .mintTENPO, "CD", .mlngCD)
-                If dtb.Rows.Count = 0 Then Return False
-                mudtSYOHN(0) = FncRecord(Of udtSYOHN)(dtb.Rows(0))
+                Return FncRead(mudtSYOHN(0), "SELECT * FROM SYOHN WHERE KAISYA = :KAISYA AND TENPO = :TENPO AND CD = :CD", "KAISYA", .mintKAISYA, "TENPO", .mintTENPO, "CD", .mlngCD)
             End With
-            Return True
         End Function
 
         ''' <summary>True when JAN mlngCd is in the product master of store mintTenpo or of the company (store 0).</summary>
@@ -418,10 +414,7 @@ Namespace clsKMF
 
         ''' <summary>Reads the customer of card code lngCCD into mudtKMF(0).</summary>
         Public Function fncGetByCCD(ByVal lngCCD As Long) As Boolean
-            Dim dtb = FncTable("SELECT * FROM KMF WHERE KAISYA = :KAISYA AND CCD = :CCD", "KAISYA", mintKaisya, "CCD", lngCCD)
-            If dtb.Rows.Count = 0 Then Return False
-            mudtKMF(0) = FncRecord(Of udtKMF)(dtb.Rows(0))
-            Return True
+            Return FncRead(mudtKMF(0), "SELECT * FROM KMF WHERE KAISYA = :KAISYA AND CCD = :CCD", "KAISYA", mintKaisya, "CCD", lngCCD)
         End Function
     End Class
 End Namespace

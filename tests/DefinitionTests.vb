@@ -58,7 +58,7 @@ Public Class DefinitionTests
         Prepare(definition:=Sub(ByRef d As mFrmH0591MTA.XmlData) d.Xml店舗 = d.Xml店舗.Replace(",0001,001,", ",0000,001,"),
                 strSQL:={"INSERT INTO TENPO VALUES (1, 2, '支店')", "INSERT INTO TENPO VALUES (1, 3, '倉庫')"})
         WriteCsv(ImportTests.GOOD_LINE)
-        Dim lstMsg As New List(Of String)
+        Dim lstMsg As List(Of String) = Nothing
         RunMain(Sub(frm)
                     Answer(Of FrmH0591MTA_設定)(Sub(f)
                                                   Assert.Equal(3, f.clb店舗.Items.Count)
@@ -66,9 +66,7 @@ Public Class DefinitionTests
                                                   f.btnOK.PerformClick()
                                               End Sub)
                     ShiftKey(frm, 5)
-                    Key(frm, 10)
-                    AnswerMsgBox(lstMsg)
-                    Key(frm, 12)
+                    lstMsg = ReadAndExecute(frm)
                     Assert.Equal(1, gintTenpo_max)
                     Assert.Equal(3, gintTenpo(1))
                 End Sub)

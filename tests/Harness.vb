@@ -237,6 +237,15 @@ Public Module Harness
                End Sub)
     End Sub
 
+    ''' <summary>F10 then F12, closing the message boxes they show; gives their texts.</summary>
+    Public Function ReadAndExecute(ByVal frm As mFrmH0591MTA) As List(Of String)
+        Dim lstMsg As New List(Of String)
+        Key(frm, 10)
+        AnswerMsgBox(lstMsg)
+        Key(frm, 12)
+        Return lstMsg
+    End Function
+
     ''' <summary>A function key as the user presses it.</summary>
     Public Sub Key(ByVal frm As mFrmH0591MTA, ByVal intKey As Integer)
         frm.CntFP.cntFkey_Down_Chk(intKey)

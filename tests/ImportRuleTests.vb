@@ -77,12 +77,8 @@ Public Class ImportRuleTests
                             End Sub,
                 strSQL:={"UPDATE SYSTM SET URDENGYO = 4", "UPDATE SEQ SET VAL = 500 WHERE NAME = 'URTZ999'"})
         WriteCsv(GOOD_LINE, GOOD_LINE, GOOD_LINE)
-        Dim lstMsg As New List(Of String)
-        RunMain(Sub(frm)
-                    Key(frm, 10)
-                    AnswerMsgBox(lstMsg)
-                    Key(frm, 12)
-                End Sub)
+        Dim lstMsg As List(Of String) = Nothing
+        RunMain(Sub(frm) lstMsg = ReadAndExecute(frm))
         Dim dtbM = Query("SELECT DENP, GYO FROM URTZM ORDER BY DENP, GYO")
         Dim intFirst As Integer = CInt(dtbM.Rows(0)("DENP"))
         Assert.True(intFirst > 500)
@@ -100,12 +96,8 @@ Public Class ImportRuleTests
         Prepare(strSQL:={"UPDATE SYSTM SET HASU = 3"})
         WriteCsv(GOOD_LINE.Replace(",20261201,101500,1001,", ",20190930,101500,1001,").Replace(",2,1100,770,2200,", ",1,1080,1080,1080,"),
                  GOOD_LINE.Replace(",1001,", ",1002,").Replace(",2,1100,770,2200,", ",1,1000,770,1000,"))
-        Dim lstMsg As New List(Of String)
-        RunMain(Sub(frm)
-                    Key(frm, 10)
-                    AnswerMsgBox(lstMsg)
-                    Key(frm, 12)
-                End Sub)
+        Dim lstMsg As List(Of String) = Nothing
+        RunMain(Sub(frm) lstMsg = ReadAndExecute(frm))
         Dim dtbM = Query("SELECT TAXRATE, URKEI, DKIN FROM URTZM ORDER BY DENP")
         Assert.Equal({"8:1000:1000", "10:909.1:700"}, dtbM.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("TAXRATE")) & ":" & CDec(r("URKEI")) & ":" & CDec(r("DKIN"))).ToArray())
     End Sub
@@ -118,12 +110,8 @@ Public Class ImportRuleTests
     Private Shared Sub FailScenario()
         Prepare(strSQL:={"CREATE TRIGGER REFUSE BEFORE INSERT ON URTZT BEGIN SELECT RAISE(ABORT, 'refused'); END"})
         WriteCsv(GOOD_LINE)
-        Dim lstMsg As New List(Of String)
-        RunMain(Sub(frm)
-                    Key(frm, 10)
-                    AnswerMsgBox(lstMsg)
-                    Key(frm, 12)
-                End Sub)
+        Dim lstMsg As List(Of String) = Nothing
+        RunMain(Sub(frm) lstMsg = ReadAndExecute(frm))
         Assert.Equal({"実行中にエラーが発生しました。"}, lstMsg)
         Assert.Equal(0, Query("SELECT * FROM URTZM").Rows.Count)
         Assert.True(File.Exists(ReadFile))
@@ -140,12 +128,8 @@ Public Class ImportRuleTests
                 strSQL:={"INSERT INTO SNAME VALUES (1, 999, 25, '在庫', 1, 0)", "INSERT INTO SNAME VALUES (1, 999, 40, '店舗', 1, 1)",
                          "INSERT INTO SNAME VALUES (1, 999, 451, 'CrossMall', 0, 1)", "INSERT INTO TANRI VALUES (1, 1, 20260101)"})
         WriteCsv(GOOD_LINE, GOOD_LINE.Replace(",1001,1,", ",1001,2,"))
-        Dim lstMsg As New List(Of String)
-        RunMain(Sub(frm)
-                    Key(frm, 10)
-                    AnswerMsgBox(lstMsg)
-                    Key(frm, 12)
-                End Sub)
+        Dim lstMsg As List(Of String) = Nothing
+        RunMain(Sub(frm) lstMsg = ReadAndExecute(frm))
         Assert.Equal(2, Query("SELECT * FROM URPRM").Rows.Count)
         Assert.Equal(3, Query("SELECT * FROM URPRT").Rows.Count)
         Assert.Equal(-4D, CDec(Query("SELECT ZKOSU FROM SYOHN WHERE TENPO = 0").Rows(0)(0)))
