@@ -9,15 +9,11 @@ Namespace GrapeCity.ActiveReports
 
     ''' <summary>A report; a subclass overrides Run to lay its pages out into Document.</summary>
     Public Class SectionReport
-        Implements IDisposable
 
         Public ReadOnly Property Document As New Document.SectionDocument
 
         Public Overridable Sub Run()
             Document.Pages.Clear()
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
     End Class
 

@@ -89,14 +89,9 @@ Namespace Oracle.DataAccess.Client
         Public Sub Add(ByVal strName As String, ByVal objValue As Object)
             mlstParams.Add(New KeyValuePair(Of String, Object)(strName.TrimStart(":"c), objValue))
         End Sub
-
-        Public Sub Clear()
-            mlstParams.Clear()
-        End Sub
     End Class
 
     Public Class OracleCommand
-        Implements IDisposable
 
         Public Property CommandText As String
         Public Property Connection As OracleConnection
@@ -137,9 +132,6 @@ Namespace Oracle.DataAccess.Client
                 Return cmd.ExecuteScalar()
             End Using
         End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-        End Sub
     End Class
 
     ''' <summary>A forward-only reader over the SQLite reader, usable by DataTable.Load.</summary>
