@@ -2,7 +2,7 @@ Imports System.Reflection
 
 ''' <summary>
 ''' 画面定義の確認（gblnRead_only True）と変更。1項目1行で 区切り0〜8（Dummy/フォルダ,項目,Flag,col,Check,Num,Zero,Byte,NULL）を表示し、
-''' 保存すると起動中の画面と同じ定義ファイルへ書き、gblnSetFlag を立てる
+''' 保存すると起動中の画面と同じ定義ファイルへ書いて画面の定義へ戻し（項目Dataへ変換）、gblnSetFlag を立てる
 ''' </summary>
 Public Class FrmH0591MTA_変更
     Inherits System.Windows.Forms.Form
@@ -72,6 +72,8 @@ Public Class FrmH0591MTA_変更
         Using writer As New System.IO.StreamWriter(mfrmMain.mstrXml画面定義_File, False, mfrmMain.Shift_JIS)
             mfrmMain.serializer.Serialize(writer, mXml画面定義)
         End Using
+        mfrmMain.mXml画面定義 = mXml画面定義
+        mfrmMain.subXml_to_項目Data()
         gblnSetFlag = True
         Me.Close()
     End Sub

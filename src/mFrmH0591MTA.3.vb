@@ -341,7 +341,7 @@ Partial Public Class mFrmH0591MTA
                 objForm.gblnRead_only = False
                 objForm.ShowDialog()
                 ' The screen is reset only when the edit form reports that the definition was
-                ' saved. The same mXml画面定義 object is handed to it.
+                ' saved. It hands the saved copy back into mXml画面定義 and converts it first.
                 If objForm.gblnSetFlag Then
                     Call sub画面初期化()
                 End If

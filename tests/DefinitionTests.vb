@@ -26,26 +26,36 @@ Public Class DefinitionTests
     End Sub
 
     <Fact>
-    Public Sub ShiftF9_SavedColumnIsReadByNextStart()
+    Public Sub ShiftF9_SavedDefinitionWorksAtOnceAndAtNextStart()
         InDomain(AddressOf ChangeScenario)
         InDomain(AddressOf NextStartScenario)
     End Sub
 
     Private Shared Sub ChangeScenario()
+        ' The saved definition works at once: no header line, the store column moved.
         Prepare()
+        WriteCsv(ImportTests.GOOD_LINE)
         RunMain(Sub(frm)
                     Answer(Of FrmH0591MTA_変更)(Sub(f)
                                                   Assert.False(f.dgv定義.ReadOnly)
-                                                  f.dgv定義.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells(0).Value) = "Xml店舗").Cells(4).Value = "017"
+                                                  Dim rows = f.dgv定義.Rows.Cast(Of DataGridViewRow)
+                                                  rows.Single(Function(r) CStr(r.Cells(0).Value) = "Xml店舗").Cells(4).Value = "017"
+                                                  rows.Single(Function(r) CStr(r.Cells(0).Value) = "Xmlヘダー").Cells(3).Value = "0000"
                                                   f.btn保存.PerformClick()
                                               End Sub)
                     ShiftKey(frm, 9)
-                    Assert.Equal(1, gudt項目Data(3).intColam)
+                    Assert.Equal("ヘダーの行はありません。", frm.lblヘッド.Text)
+                    Assert.Equal(17, gudt項目Data(3).intColam)
+                    Key(frm, 10)
+                    Assert.Equal("2", frm.lblRead_Co.Text)
                 End Sub)
     End Sub
 
     Private Shared Sub NextStartScenario()
-        RunMain(Sub(frm) Assert.Equal(17, gudt項目Data(3).intColam))
+        RunMain(Sub(frm)
+                    Assert.Equal(17, gudt項目Data(3).intColam)
+                    Assert.Equal("ヘダーの行はありません。", frm.lblヘッド.Text)
+                End Sub)
     End Sub
 
     <Fact>
