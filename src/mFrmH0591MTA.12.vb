@@ -367,6 +367,7 @@ MsgLoop:
                         .Arguments = " " & Format(gintSEQ, "0") & " "
                     End With
                     Cls.Start()
+                    Cls.Dispose()
                 End If
             End If
         End If

@@ -209,6 +209,10 @@ Partial Public Class mFrmH0591MTA
                 Me.Close()
 
             Case 3
+                ' 中止 lets go of the files the read holds, so that they can be read again.
+                If gblnRead_File_Lock Then Fs_READ.Close() : gblnRead_File_Lock = False
+                If gblnOK_File_Lock Then Fs_OK.Close() : gblnOK_File_Lock = False
+                If gblnNG_File_Lock Then Fs_NG.Close() : gblnNG_File_Lock = False
                 Call sub画面初期化()
 
             Case 5      'ｴﾗｰ表示
@@ -284,7 +288,7 @@ Partial Public Class mFrmH0591MTA
                 ' Key states go into Fkey first and are then applied through subFkey_Function, so
                 ' later restores after dialogs keep these settings.
                 Fkey(1) = True
-                Fkey(3) = False
+                Fkey(3) = True
 
                 ' Error view, print, PDF and CSV are enabled only when there are warning or error
                 ' rows.

@@ -140,9 +140,16 @@ Partial Public Class mFrmH0591MTA
                                     MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 gobjCommDB.psbログ出力("移動ロック日 " & Format(gintLockDate, "0000/00/00") & " 以前のデータが含まれています。")
                 RtnVal = False
-                Exit Function
+                gblnRead_File_Lock = False
+                GoTo PROC_EXIT
             End If
             blnRtnCd = FncCSV読込処理_GO()
+            ' A file of another kind ends the read here: nothing is counted and the file stays free.
+            If blnRtnCd = False Then
+                gblnRead_File_Lock = False
+                RtnVal = False
+                GoTo PROC_EXIT
+            End If
 
             lblOK_Co.Text = Format(gintOK_Co, "#0")
             lblOKNG_Co.Text = Format(gintOKNG_Co, "#0")
@@ -413,10 +420,12 @@ PROC_EXIT:
                 '内部伝票の場合
                 If gudtURTZ(intI).mintGYO = 999 Then
                     ' An internal-slip row that follows a duplicated slip is flagged as a
-                    ' duplicate itself and gets no number.
+                    ' duplicate itself and gets no number; it ends that slip, so the flag is
+                    ' cleared for the rows after it.
                     If blnBREAK = True Then
                         gudtURTZ(intI).mstrErr = gudtURTZ(intI).mstrErr & ",(伝票重複エラー)"
                         gudtURTZ(intI).mintERR = 9
+                        blnBREAK = False
                     Else
                         blnBREAK = False
                         intSAVE_GYO = intSAVE_GYO + 1

@@ -248,9 +248,11 @@ Partial Public Class mFrmH0591MTA
                 Else '数値
                     strData = "0"
                 End If
+                Call FncFncCSV_Data_Set(intLine, intXml, strData)
             Else  '空白はエラー
                 Call FncFncCSV_Data_Set(intLine, 90, "1")
                 Call FncFncCSV_Data_Set(intLine, 91, strNAME & "(Nu)")
+                FncCSV_Data_Check_Main = False
                 Exit Function
             End If
         ElseIf FncNumeric_check(strData, intNumeric) = True Then
@@ -262,14 +264,17 @@ Partial Public Class mFrmH0591MTA
                 Else
                     Call FncFncCSV_Data_Set(intLine, 90, "1")
                     Call FncFncCSV_Data_Set(intLine, 91, strNAME & "(B)")
+                    FncCSV_Data_Check_Main = False
                 End If
             Else
                 Call FncFncCSV_Data_Set(intLine, 90, "1")
                 Call FncFncCSV_Data_Set(intLine, 91, strNAME & "(Z)")
+                FncCSV_Data_Check_Main = False
             End If
         Else
             Call FncFncCSV_Data_Set(intLine, 90, "1")
             Call FncFncCSV_Data_Set(intLine, 91, strNAME & "(N)")
+            FncCSV_Data_Check_Main = False
         End If
 
     End Function

@@ -90,9 +90,7 @@ Partial Public Class mFrmH0591MTA
                     If intCheck = 1 Then
                         If FncKMF_Check(.mlngKYAKU) = False Then
                             .mintERR = gintERRType
-                            ' Whichever field fails, the store code is the value shown in this
-                            ' message.
-                            .mstrErr = .mstrErr & "," & strTitle & "(" & .mintTENPO & ")"
+                            .mstrErr = .mstrErr & "," & strTitle & "(" & .mlngKYAKU & ")"
                         End If
                     End If
                 Case 8
@@ -100,7 +98,7 @@ Partial Public Class mFrmH0591MTA
                     If intCheck = 1 Then
                         If FncCCD_Check(.mlngCCD) = False Then
                             .mintERR = gintERRType
-                            .mstrErr = .mstrErr & "," & strTitle & "(" & .mintTENPO & ")"
+                            .mstrErr = .mstrErr & "," & strTitle & "(" & .mlngCCD & ")"
                         End If
                     End If
                     ' If the line has no error so far and item 7 is not flagged, the customer code

@@ -11,21 +11,24 @@ Public Class ImportRuleTests
     End Sub
 
     Private Shared Sub LineChecksScenario()
-        Prepare()
+        ' A blank register is allowed: it is read as 0, which the register check refuses.
+        Prepare(definition:=Sub(ByRef d As mFrmH0591MTA.XmlData) d.Xmlレジ = d.Xmlレジ.Replace(",0004,1,", ",0004,0,"))
         WriteCsv("1,20261201,101500,1001,1,1,1,4901234567894,,10",
                  GOOD_LINE.Replace(",1001,1,1,1,", ",1002,1,5,1,"),
                  GOOD_LINE.Replace(",4901234567894,", ",4901234567890,"),
                  GOOD_LINE.Replace(",2,1100,770,2200,", ",2,1100,770,2000,"),
-                 GOOD_LINE.Replace(",1,1,1,4901", ",1,1,3,4901"))
+                 GOOD_LINE.Replace(",1,1,1,4901", ",1,1,3,4901"),
+                 GOOD_LINE.Replace(",1001,1,1,1,", ",1003,1,,1,"))
         RunMain(Sub(frm)
                     Key(frm, 10)
                     Assert.Equal("0", frm.lblOK_Co.Text)
-                    Assert.Equal("5", frm.lblNG_CO.Text)
+                    Assert.Equal("6", frm.lblNG_CO.Text)
                     Assert.Contains("全体長(10)", gudtURTZ(1).mstrErr)
                     Assert.Contains("レジ(5)", gudtURTZ(2).mstrErr)
                     Assert.Contains("商品(4901234567890)", gudtURTZ(3).mstrErr)
                     Assert.Contains("売上売価合計税込(C)", gudtURTZ(4).mstrErr)
                     Assert.Contains("区分(C)", gudtURTZ(5).mstrErr)
+                    Assert.Contains("レジ(0)", gudtURTZ(6).mstrErr)
                     Assert.False(frm.CntFP.mcntFPintF_FUNC(12))
                 End Sub)
     End Sub
@@ -37,12 +40,16 @@ Public Class ImportRuleTests
 
     Private Shared Sub DuplicateScenario()
         Prepare(strSQL:={"INSERT INTO URTZT (KAISYA, SDATE, TENPO, REGNO, KUBN, DENP, KYAKU, TANTO, GYO) VALUES (1, 20261201, 1, 1, 1, 2000, 0, 1, 1)"})
-        WriteCsv(GOOD_LINE, GOOD_LINE.Replace(",1001,", ",1002,"), GOOD_LINE, GOOD_LINE.Replace(",1001,", ",2000,"))
+        ' Line 999 ends a slip: the one of slip 2000 goes with it, that of slip 1003 is a slip of its own.
+        WriteCsv(GOOD_LINE, GOOD_LINE.Replace(",1001,", ",1002,"), GOOD_LINE, GOOD_LINE.Replace(",1001,", ",2000,"),
+                 GOOD_LINE.Replace(",1001,1,", ",2000,999,"), GOOD_LINE.Replace(",1001,1,", ",1003,999,"))
         RunMain(Sub(frm)
                     Key(frm, 10)
-                    Assert.Equal("2", frm.lblOK_Co.Text)
+                    Assert.Equal("3", frm.lblOK_Co.Text)
                     Assert.Contains("(内部伝票重複エラー)", gudtURTZ(3).mstrErr)
                     Assert.Contains("(外部伝票重複エラー)", gudtURTZ(4).mstrErr)
+                    Assert.Contains("(伝票重複エラー)", gudtURTZ(5).mstrErr)
+                    Assert.Equal(0, gudtURTZ(6).mintERR)
                 End Sub)
     End Sub
 
@@ -61,6 +68,28 @@ Public Class ImportRuleTests
                     Assert.Equal({"移動ロック日 2026/11/30 以前のデータが含まれています。取り込みできません。"}, lstMsg)
                     Assert.False(frm.CntFP.mcntFPintF_FUNC(12))
                     Assert.Equal("", frm.lblOK_Co.Text)
+                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub F10_FileOfAnotherKind_ReadsNothing()
+        InDomain(AddressOf KindScenario)
+    End Sub
+
+    Private Shared Sub KindScenario()
+        Prepare(definition:=Sub(ByRef d As mFrmH0591MTA.XmlData) d.Xml種別 = d.Xml種別.Replace("売上データ,0000", "売上データ,0001"))
+        File.WriteAllLines(ReadFile, {"仕入データ", CSV_HEAD, GOOD_LINE})
+        Dim lstMsg As New List(Of String)
+        RunMain(Sub(frm)
+                    AnswerMsgBox(lstMsg)
+                    Key(frm, 10)
+                    Assert.Equal({"ファイルの種別が違います。"}, lstMsg)
+                    Assert.False(frm.CntFP.mcntFPintF_FUNC(12))
+                    Assert.Equal("", frm.lblOK_Co.Text)
+                    ' The file is free again: it can be mended and read.
+                    File.WriteAllLines(ReadFile, {"売上データ", CSV_HEAD, GOOD_LINE})
+                    Key(frm, 10)
+                    Assert.Equal("1", frm.lblOK_Co.Text)
                 End Sub)
     End Sub
 
@@ -111,10 +140,20 @@ Public Class ImportRuleTests
         Prepare(strSQL:={"CREATE TRIGGER REFUSE BEFORE INSERT ON URTZT BEGIN SELECT RAISE(ABORT, 'refused'); END"})
         WriteCsv(GOOD_LINE)
         Dim lstMsg As List(Of String) = Nothing
-        RunMain(Sub(frm) lstMsg = ReadAndExecute(frm))
-        Assert.Equal({"実行中にエラーが発生しました。"}, lstMsg)
-        Assert.Equal(0, Query("SELECT * FROM URTZM").Rows.Count)
-        Assert.True(File.Exists(ReadFile))
+        RunMain(Sub(frm)
+                    lstMsg = ReadAndExecute(frm)
+                    Assert.Equal(0, Query("SELECT * FROM URTZM").Rows.Count)
+                    Assert.True(File.Exists(ReadFile))
+                    ' Nothing stays locked: once the refusal is gone, 中止 and a new read put the file in.
+                    Query("DROP TRIGGER REFUSE")
+                    Key(frm, 3)
+                    AnswerMsgBox(lstMsg)
+                    Key(frm, 10)
+                    Key(frm, 12)
+                End Sub)
+        Assert.Equal({"実行中にエラーが発生しました。", "実行処理を終了しました。"}, lstMsg)
+        Assert.Equal(1, Query("SELECT * FROM URTZM").Rows.Count)
+        Assert.False(File.Exists(ReadFile))
     End Sub
 
     <Fact>

@@ -21,6 +21,7 @@ Public Class ImportTests
                     Assert.Equal("1", frm.lblNG_CO.Text)
                     Assert.True(frm.CntFP.mcntFPintF_FUNC(12))
                     Assert.False(frm.CntFP.mcntFPintF_FUNC(10))
+                    Assert.True(frm.CntFP.mcntFPintF_FUNC(3))
                     Assert.True(frm.CntFP.mcntFPintF_FUNC(5))
                     Assert.Contains("店舗(9)", gudtURTZ(3).mstrErr)
                 End Sub)
