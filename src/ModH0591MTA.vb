@@ -99,7 +99,7 @@ Public Module ModH0591MTA
 
     ''' <summary>起動パラメータ（gudtCommandData の要素）</summary>
     Public Structure CommandData
-        Public mstrConnand As String
+        Public mstrCommand As String
     End Structure
 
     ''' <summary>帳票・CSVの見出し（gudt帳票ヘッダー項目Data の要素）</summary>

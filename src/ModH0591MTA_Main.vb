@@ -194,7 +194,7 @@ Public Module ModH0591MTA_Main
     ''' <summary>
     ''' 正常ファイル（定義202：フォルダ\名称_yyyyMMdd.csv）のうち、定義202のフラグの日数より古いものを削除する
     ''' </summary>
-    Public Sub SubOK_FIle_Delete()
+    Public Sub SubOK_File_Delete()
         Dim strFolder As String = gudt項目Data(202).strDummy
         Dim strName As String = gudt項目Data(202).strName
         Dim intDays As Integer = gudt項目Data(202).intFlag

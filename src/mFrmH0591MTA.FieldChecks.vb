@@ -143,8 +143,8 @@ Partial Public Class mFrmH0591MTA
         ' A line with too few columns is rejected with codes 92/91 and the actual column count.
         ' Extra columns beyond gintMaxColumn are ignored.
         If strStr.Length < gintMaxColumn Then
-            Call FncFncCSV_Data_Set(intLine, 92, "9")
-            Call FncFncCSV_Data_Set(intLine, 91, "全体長(" & strStr.Length & ")")
+            Call FncCSV_Data_Set(intLine, 92, "9")
+            Call FncCSV_Data_Set(intLine, 91, "全体長(" & strStr.Length & ")")
             FncCSV_Data_処理 = False
         Else
             ' These defaults are set before any field is read. The register number and type are
@@ -248,10 +248,10 @@ Partial Public Class mFrmH0591MTA
                 Else '数値
                     strData = "0"
                 End If
-                Call FncFncCSV_Data_Set(intLine, intXml, strData)
+                Call FncCSV_Data_Set(intLine, intXml, strData)
             Else  '空白はエラー
-                Call FncFncCSV_Data_Set(intLine, 90, "1")
-                Call FncFncCSV_Data_Set(intLine, 91, strNAME & "(Nu)")
+                Call FncCSV_Data_Set(intLine, 90, "1")
+                Call FncCSV_Data_Set(intLine, 91, strNAME & "(Nu)")
                 FncCSV_Data_Check_Main = False
                 Exit Function
             End If
@@ -260,20 +260,20 @@ Partial Public Class mFrmH0591MTA
             ' numeric text.
             If FncZero_check(strData, intZero, intNumeric) = True Then
                 If FncByte_check(strData, intByte, intNumeric) = True Then
-                    Call FncFncCSV_Data_Set(intLine, intXml, strData)
+                    Call FncCSV_Data_Set(intLine, intXml, strData)
                 Else
-                    Call FncFncCSV_Data_Set(intLine, 90, "1")
-                    Call FncFncCSV_Data_Set(intLine, 91, strNAME & "(B)")
+                    Call FncCSV_Data_Set(intLine, 90, "1")
+                    Call FncCSV_Data_Set(intLine, 91, strNAME & "(B)")
                     FncCSV_Data_Check_Main = False
                 End If
             Else
-                Call FncFncCSV_Data_Set(intLine, 90, "1")
-                Call FncFncCSV_Data_Set(intLine, 91, strNAME & "(Z)")
+                Call FncCSV_Data_Set(intLine, 90, "1")
+                Call FncCSV_Data_Set(intLine, 91, strNAME & "(Z)")
                 FncCSV_Data_Check_Main = False
             End If
         Else
-            Call FncFncCSV_Data_Set(intLine, 90, "1")
-            Call FncFncCSV_Data_Set(intLine, 91, strNAME & "(N)")
+            Call FncCSV_Data_Set(intLine, 90, "1")
+            Call FncCSV_Data_Set(intLine, 91, strNAME & "(N)")
             FncCSV_Data_Check_Main = False
         End If
 

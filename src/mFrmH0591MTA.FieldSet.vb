@@ -7,9 +7,9 @@ Partial Public Class mFrmH0591MTA
     ''' processing. They set .mintERR and append to .mstrErr, and later fields on the same line may
     ''' read values that earlier items stored.
     ''' </summary>
-    Private Function FncFncCSV_Data_Set(ByVal intLine As Integer, ByVal intXml As Integer, ByVal strData As String) As Boolean
+    Private Function FncCSV_Data_Set(ByVal intLine As Integer, ByVal intXml As Integer, ByVal strData As String) As Boolean
         ' The result is always True. Validation outcomes are recorded only on the line record.
-        FncFncCSV_Data_Set = True
+        FncCSV_Data_Set = True
 
         Dim intCheck As Integer
         Dim strTitle As String = ""

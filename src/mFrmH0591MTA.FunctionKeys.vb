@@ -118,7 +118,7 @@ Partial Public Class mFrmH0591MTA
         CntFP.cntsubFP_Disp(1)   'ファンクションパネル表示
         Call sub画面初期化()
         ' This runs after the screen reset and before staff sign-in.
-        Call ModH0591MTA_Main.SubOK_FIle_Delete()
+        Call ModH0591MTA_Main.SubOK_File_Delete()
         mblnChk_Cancel = False
         Call subTANTO_Get(False)
         CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "####0")
