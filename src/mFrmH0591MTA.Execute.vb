@@ -176,7 +176,7 @@ MsgLoop:
 
     Private Function Fnc実行処理() As Boolean
 
-        Dim i, ia As Integer
+        Dim i, intTenpoCd As Integer
 
         Fnc実行処理 = True
 
@@ -197,7 +197,7 @@ MsgLoop:
                     For i = 0 To .mintTenpo_Max - 1
                         If .mudtTENPO_SET(i).blnTSEL = True Then
 
-                            ia = .mudtTENPO_SET(i).intCd
+                            intTenpoCd = .mudtTENPO_SET(i).intCd
 
                             gintTenpo_max = gintTenpo_max + 1
 
@@ -206,7 +206,7 @@ MsgLoop:
                             ' processing still runs.
                             ReDim Preserve gintTenpo(gintTenpo_max)
 
-                            gintTenpo(gintTenpo_max) = ia
+                            gintTenpo(gintTenpo_max) = intTenpoCd
 
                         End If
                     Next i
@@ -223,12 +223,10 @@ MsgLoop:
 
     Private Function Fnc実行処理_Main() As Boolean
 
-        Dim mintCo As Integer
-        Dim Cls As Process
+        Dim objProcess As Process
 
         Fnc実行処理_Main = True
 
-        mintCo = CInt(lblRead_Co.Text)
         gintWrite_Co = 0
         gintTouroku_Co = 0
 
@@ -361,13 +359,13 @@ MsgLoop:
                 If gintCrossMall_Max <> 0 Then
                     ' H0171MT.exe is started only after the commit, so it runs against data
                     ' already committed. It receives gintSEQ as its only argument.
-                    Cls = New Process
-                    With Cls.StartInfo
+                    objProcess = New Process
+                    With objProcess.StartInfo
                         .FileName = gstrAPL_PATH & "\" & "H0171MT.exe"
                         .Arguments = " " & Format(gintSEQ, "0") & " "
                     End With
-                    Cls.Start()
-                    Cls.Dispose()
+                    objProcess.Start()
+                    objProcess.Dispose()
                 End If
             End If
         End If
@@ -402,16 +400,16 @@ MsgLoop:
 
     Private Sub SubURTZ_配列_Max_Get()
 
-        Dim mintCo As Integer
+        Dim intMax As Integer
         Dim intLine As Integer
 
         Dim dtrowTemp As DataRow
 
-        mintCo = CInt(lblRead_Co.Text)
+        intMax = CInt(lblRead_Co.Text)
 
         Urtzt101Rows.Clear()
 
-        For intLine = 1 To mintCo
+        For intLine = 1 To intMax
             ' Only code 9 excludes a line. Codes 0 to 8 are still counted and written, one summary
             ' row per line.
             If gudtURTZ(intLine).mintERR < 9 Then
@@ -458,7 +456,7 @@ MsgLoop:
     ''' </summary>
     Private Sub subURTZT_Max_get(ByVal intLine As Integer)
 
-        Dim datCmpData As Decimal
+        Dim decCreditKei As Decimal
         Dim Row As DataRow
         With gudtURTZ(intLine)
 
@@ -468,12 +466,12 @@ MsgLoop:
             ' rows.
             gintUrtzT_Max = gintUrtzT_Max + 1
 
-            datCmpData = .mdecKEI1 + .mdecKEI2 + .mdecKEI3 + .mdecKEI4 + .mdecKEI5 _
+            decCreditKei = .mdecKEI1 + .mdecKEI2 + .mdecKEI3 + .mdecKEI4 + .mdecKEI5 _
                         + .mdecKEI6 + .mdecKEI7 + .mdecKEI8 + .mdecKEI9 + .mdecKEI10 _
                         + .mdecKEI11 + .mdecKEI12 + .mdecKEI13 + .mdecKEI14 + .mdecKEI15 _
                         + .mdecKEI16 + .mdecKEI17 + .mdecKEI18 + .mdecKEI19 + .mdecKEI20
 
-            If datCmpData = 0 Then
+            If decCreditKei = 0 Then
                 gintUrtzT_Max = gintUrtzT_Max + 1
 
             Else
@@ -571,10 +569,10 @@ MsgLoop:
 
     Private Sub SubURTZ_配列_Data_set()
 
-        Dim mintCo As Integer
+        Dim intMax As Integer
         Dim intLine As Integer
 
-        mintCo = CInt(lblRead_Co.Text)
+        intMax = CInt(lblRead_Co.Text)
 
         gintWrite_Co = 0
         gintTouroku_Co = 0
@@ -583,7 +581,7 @@ MsgLoop:
 
         Urtzt101Rows.Clear()
 
-        For intLine = 1 To mintCo
+        For intLine = 1 To intMax
 
             If gudtURTZ(intLine).mintERR < 9 Then
                 gintWrite_Co = gintWrite_Co + 1
@@ -758,7 +756,7 @@ MsgLoop:
     '    / / <機能説明>   PDFファイルパス取得を行う
     '    / / <備考>       なし
     '    / /-------------------------------------------------------
-    Private Function subPDFFile_Out() As Integer
+    Private Function FncPDFFile_Out() As Integer
 
         Dim strFileName As String
 
@@ -775,11 +773,11 @@ MsgLoop:
         strFileName = gobjCommDB.mstrCSV_Write_File_Name
         '動作状況の表示
 
-        subPDFFile_Out = gobjCommDB.mintCSV_Write_Status
+        FncPDFFile_Out = gobjCommDB.mintCSV_Write_Status
 
         ' The write status is returned unchanged. 0, 1 and 2 each map to their own message, and
         ' any other value maps to message 20.
-        Select Case subPDFFile_Out
+        Select Case FncPDFFile_Out
             Case 0
                 With gobjCommDB
                     If .FncGET_MSG(29, 29) = True Then

@@ -250,8 +250,8 @@ Partial Public Class mFrmH0591MTA
                     End If
                 End With
                 CntFP.cntsubFP_Disp(5)
-                ' The PDF preview opens only when subPDFFile_Out returns 0.
-                intRtn = subPDFFile_Out()
+                ' The PDF preview opens only when FncPDFFile_Out returns 0.
+                intRtn = FncPDFFile_Out()
                 If intRtn = 0 Then
                     gintPrintType = 3
                     objRpt.ShowDialog()
@@ -537,9 +537,9 @@ Partial Public Class mFrmH0591MTA
 
 #Region "ＣＳＶ書込処理"
     Private Function FncCSV検索処理() As Boolean
-        Dim bTrue As Boolean
+        Dim RtnVal As Boolean
 
-        bTrue = True
+        RtnVal = True
         With gobjCommDB
             .mstrCSV_Read_Title = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "ＣＳＶ書出し"
             If gintIniCSV_READ_Last = 1 Then
@@ -556,25 +556,25 @@ Partial Public Class mFrmH0591MTA
             ' 22. Status 3 returns False without a message.
             Select Case .mintCSV_Read_Status
                 Case 0        ' 実行
-                    bTrue = True
+                    RtnVal = True
                     gstrCSV_File_Name = .mstrCSV_Read_File_Name
                 Case 1
                     If .FncGET_MSG(21, 21) = True Then
                         CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
                     CntFP.cntsubFP_Disp(5)
-                    bTrue = False
+                    RtnVal = False
                 Case 2
                     If .FncGET_MSG(22, 22) = True Then
                         CntFP.mcntFPstrMsg = .mstrMsg_1
                     End If
                     CntFP.cntsubFP_Disp(5)
-                    bTrue = False
+                    RtnVal = False
                 Case 3
-                    bTrue = False
+                    RtnVal = False
             End Select
         End With
-        FncCSV検索処理 = bTrue
+        FncCSV検索処理 = RtnVal
     End Function
 
 

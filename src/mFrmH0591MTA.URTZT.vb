@@ -20,11 +20,9 @@ Partial Public Class mFrmH0591MTA
     '　URTZT セット
     '****************************************
     Private Sub subURTZT_Set(ByVal intLine As Integer)
-        ' Despite its prefix, this is a Decimal, so fractional payment amounts are summed without
-        ' truncation.
-        Dim intCreditKei As Decimal                         '各売上登録用
+        Dim decCreditKei As Decimal                         '各売上登録用
         Dim intGyo As Integer = 1                           'URTZTの行数
-        Dim intMinasFlg As Integer                          '負の倍率
+        Dim intSign As Integer                              '負の倍率
         Dim strURTZ_MIX As String                           'ログ用
         Dim r As DataRow                                    'Urtzt101Rows用
 
@@ -48,9 +46,9 @@ Partial Public Class mFrmH0591MTA
         ' header row's totals are never multiplied by this sign, and neither are the tax-rate
         ' rows.
         If dr_urtzt(intLine).mintKUBN = 2 And dr_urtzt(intLine).mdecKOSU > 0 Then
-            intMinasFlg = -1
+            intSign = -1
         Else
-            intMinasFlg = 1
+            intSign = 1
         End If
 
         ' The header row is filled field by field rather than through SubURTZT_配列_Set2, because it
@@ -97,7 +95,7 @@ Partial Public Class mFrmH0591MTA
         intGyo = intGyo + 1
 
         '■■■■■■　Mod Start 消費税対応　■■■■■■■■■■■■■■■■■
-        intCreditKei = dr_urtzt(intLine).mdecKEI1 + _
+        decCreditKei = dr_urtzt(intLine).mdecKEI1 + _
                     dr_urtzt(intLine).mdecKEI2 + _
                     dr_urtzt(intLine).mdecKEI3 + _
                     dr_urtzt(intLine).mdecKEI4 + _
@@ -122,8 +120,8 @@ Partial Public Class mFrmH0591MTA
         ' only one payment row (DKUBN 1, amount gdecURKEIS) is written, even if some amounts are
         ' non-zero. For example, KEI1 = 500 and KEI3 = -500 produce that single row and no KEI1 or
         ' KEI3 rows.
-        intCreditKei = intCreditKei * intMinasFlg
-        If intCreditKei = 0 Then
+        decCreditKei = decCreditKei * intSign
+        If decCreditKei = 0 Then
             'sng計=0の時
             SubURTZT_配列_Set1()
             ' SubURTZT_配列_Set1 must come first. It advances gintUrtzT_Co, and every field write
@@ -146,7 +144,7 @@ Partial Public Class mFrmH0591MTA
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 1
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI1 * intMinasFlg
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI1 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -161,7 +159,7 @@ Partial Public Class mFrmH0591MTA
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 2
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI2 * intMinasFlg
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI2 * intSign
                 ' Only the KEI2 row carries Credit_No and Credit_Kai, in DATA2 and DATA3. For
                 ' other payment rows these stay 0 from SubURTZT_配列_Set2.
                 gobjURTZ配列.TmDecDATA2(gintUrtzT_Co) = dr_urtzt(intLine).mintCredit_No
@@ -180,7 +178,7 @@ Partial Public Class mFrmH0591MTA
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 3
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI3 * intMinasFlg
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI3 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -195,7 +193,7 @@ Partial Public Class mFrmH0591MTA
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 4
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI4 * intMinasFlg
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI4 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -210,7 +208,7 @@ Partial Public Class mFrmH0591MTA
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 5
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI5 * intMinasFlg
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI5 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -225,7 +223,7 @@ Partial Public Class mFrmH0591MTA
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 6
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI6 * intMinasFlg
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI6 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -240,7 +238,7 @@ Partial Public Class mFrmH0591MTA
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 7
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI7 * intMinasFlg
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI7 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -255,7 +253,7 @@ Partial Public Class mFrmH0591MTA
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 8
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI8 * intMinasFlg
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI8 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -270,7 +268,7 @@ Partial Public Class mFrmH0591MTA
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 9
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI9 * intMinasFlg
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI9 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -285,7 +283,7 @@ Partial Public Class mFrmH0591MTA
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 10
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI10 * intMinasFlg
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI10 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -300,7 +298,7 @@ Partial Public Class mFrmH0591MTA
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 11
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI11 * intMinasFlg
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI11 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -315,7 +313,7 @@ Partial Public Class mFrmH0591MTA
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 12
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI12 * intMinasFlg
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI12 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -330,7 +328,7 @@ Partial Public Class mFrmH0591MTA
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 13
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI13 * intMinasFlg
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI13 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -345,7 +343,7 @@ Partial Public Class mFrmH0591MTA
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 14
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI14 * intMinasFlg
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI14 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -360,7 +358,7 @@ Partial Public Class mFrmH0591MTA
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 15
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI15 * intMinasFlg
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI15 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -375,7 +373,7 @@ Partial Public Class mFrmH0591MTA
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 16
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI16 * intMinasFlg
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI16 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -390,7 +388,7 @@ Partial Public Class mFrmH0591MTA
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 17
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI17 * intMinasFlg
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI17 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -405,7 +403,7 @@ Partial Public Class mFrmH0591MTA
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 18
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI18 * intMinasFlg
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI18 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -420,7 +418,7 @@ Partial Public Class mFrmH0591MTA
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 19
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI19 * intMinasFlg
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI19 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -435,7 +433,7 @@ Partial Public Class mFrmH0591MTA
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 20
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI20 * intMinasFlg
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI20 * intSign
 
                 intGyo = intGyo + 1
             End If
