@@ -13,56 +13,51 @@ Partial Public Class mFrmH0591MTA
     ''' </summary>
     Private Sub subDKINUKIN_SYORI(ByVal intline As Integer)
 
-        Dim xKIN As Decimal
-        Dim xKINS As Decimal
-        Dim xUKIN As Decimal
-        Dim xUKINS As Decimal
-        Dim xkensaku As Decimal
-        Dim xkensaku1 As Decimal
+        Dim decSyohnUKIN As Decimal
+        Dim decSyohnUKINS As Decimal
+        Dim decSyohnDKIN As Decimal
+        Dim decSyohnDKINS As Decimal
 
-        Dim clsTAX1 As cls共通処理.cls共通.mclsTAX
+        Dim objTAX As cls共通処理.cls共通.mclsTAX
 
-        Dim xCHECK_FUDA As Integer
-        Dim i As Integer
-        Dim A1 As Integer
-        Dim A0 As Integer
+        Dim intDKIN_Flag As Integer
+        Dim intDKINS_Flag As Integer
+        Dim intUKIN_Flag As Integer
+        Dim intUKINS_Flag As Integer
 
-        xCHECK_FUDA = gudt項目Data(1 + 23).intFlag
-        i = gudt項目Data(1 + 24).intFlag
-        A1 = gudt項目Data(1 + 25).intFlag
-        A0 = gudt項目Data(1 + 26).intFlag
-        Dim T1 As Integer
-        Dim R1 As Integer
-        T1 = gudt項目Data(1 + 27).intFlag
-        R1 = gudt項目Data(1 + 28).intFlag
+        intDKIN_Flag = gudt項目Data(24).intFlag
+        intDKINS_Flag = gudt項目Data(25).intFlag
+        intUKIN_Flag = gudt項目Data(26).intFlag
+        intUKINS_Flag = gudt項目Data(27).intFlag
+        Dim intURKIN_Flag As Integer
+        Dim intURKINS_Flag As Integer
+        intURKIN_Flag = gudt項目Data(28).intFlag
+        intURKINS_Flag = gudt項目Data(29).intFlag
 
-        Dim E As Integer
-        Dim Exx As Integer
-        Dim Sxx As Integer
-        Dim r As Integer
-        E = gudt項目Data(1 + 29).intFlag
-        Exx = gudt項目Data(1 + 30).intFlag
-        Sxx = gudt項目Data(1 + 31).intFlag
-        r = gudt項目Data(1 + 32).intFlag
-        Dim T As Integer
-        Dim S As Integer
-        T = gudt項目Data(1 + 33).intFlag
-        S = gudt項目Data(1 + 34).intFlag
+        Dim intDKEI_Flag As Integer
+        Dim intDKEIS_Flag As Integer
+        Dim intUKEI_Flag As Integer
+        Dim intUKEIS_Flag As Integer
+        intDKEI_Flag = gudt項目Data(30).intFlag
+        intDKEIS_Flag = gudt項目Data(31).intFlag
+        intUKEI_Flag = gudt項目Data(32).intFlag
+        intUKEIS_Flag = gudt項目Data(33).intFlag
+        Dim intURKEI_Flag As Integer
+        Dim intURKEIS_Flag As Integer
+        intURKEI_Flag = gudt項目Data(34).intFlag
+        intURKEIS_Flag = gudt項目Data(35).intFlag
 
-        clsTAX1 = New cls共通処理.cls共通.mclsTAX
+        objTAX = New cls共通処理.cls共通.mclsTAX
 
         With gobjSyohn.mudtSYOHN(0)
-            xkensaku = .mdecDKIN
-            xkensaku1 = .mdecDKINS
-            xUKIN = .mdecUKIN
-            xUKINS = .mdecUKINS
-            xKIN = .mdecUKIN
-            xKINS = .mdecUKINS
+            decSyohnDKIN = .mdecDKIN
+            decSyohnDKINS = .mdecDKINS
+            decSyohnUKIN = .mdecUKIN
+            decSyohnUKINS = .mdecUKINS
             ' Lines whose tax number matches the product's EffectiveTaxNo2 take their with-tax
             ' defaults from mdecUKINS_K2 instead of mdecUKINS.
             If gudtURTZ(intline).mintTAXNO = .EffectiveTaxNo2 Then
-                xUKINS = .mdecUKINS_K2
-                xKINS = .mdecUKINS_K2
+                decSyohnUKINS = .mdecUKINS_K2
             End If
         End With
 
@@ -70,145 +65,145 @@ Partial Public Class mFrmH0591MTA
             ' In a single-line If, both statements after Then are conditional. For this tax class,
             ' both rates are zeroed before any conversion below.
             If .mintTAXKUBN = 2 Then .mdecTAXRATE = 0 : .mdecTAXRATE_D = 0
-            If xCHECK_FUDA = 0 Then
-                If E = 1 Then
+            If intDKIN_Flag = 0 Then
+                If intDKEI_Flag = 1 Then
                     ' Decimal division throws DivideByZeroException when KOSU is 0, and so do the
                     ' other divisions by KOSU below.
                     .mdecDKIN = .mdecDKEI / .mdecKOSU
-                    xCHECK_FUDA = 1
+                    intDKIN_Flag = 1
 
-                ElseIf i = 1 Then
-                    .mdecDKIN = clsTAX1.GetPriceWithoutTax(.mdecDKINS, .mdecTAXRATE_D, 2, mintHasu)
-                    xCHECK_FUDA = 1
+                ElseIf intDKINS_Flag = 1 Then
+                    .mdecDKIN = objTAX.GetPriceWithoutTax(.mdecDKINS, .mdecTAXRATE_D, 2, mintHasu)
+                    intDKIN_Flag = 1
 
                 Else
-                    ' The master price leaves xCHECK_FUDA at 0, so DKINS below is not derived from
+                    ' The master price leaves intDKIN_Flag at 0, so DKINS below is not derived from
                     ' it and takes the master with-tax price instead.
-                    .mdecDKIN = xkensaku
+                    .mdecDKIN = decSyohnDKIN
                 End If
             End If
 
-            If i = 0 Then
-                If Exx = 1 Then
+            If intDKINS_Flag = 0 Then
+                If intDKEIS_Flag = 1 Then
                     .mdecDKINS = .mdecDKEIS / .mdecKOSU
-                    i = 1
+                    intDKINS_Flag = 1
 
-                ElseIf xCHECK_FUDA = 1 Then
-                    .mdecDKINS = clsTAX1.GetPriceWithTax(.mdecDKIN, .mdecTAXRATE_D, 2, mintHasu)
-                    i = 1
+                ElseIf intDKIN_Flag = 1 Then
+                    .mdecDKINS = objTAX.GetPriceWithTax(.mdecDKIN, .mdecTAXRATE_D, 2, mintHasu)
+                    intDKINS_Flag = 1
 
                 Else
-                    .mdecDKINS = xkensaku1
+                    .mdecDKINS = decSyohnDKINS
                 End If
             End If
 
             ' Totals given as input are kept as they are, not recomputed. For example, DKEI 300
             ' and KOSU 3 give DKIN 100, and DKEI stays 300 even if tax conversion later changes
             ' DKINS.
-            If E = 0 Then
+            If intDKEI_Flag = 0 Then
                 .mdecDKEI = .mdecDKIN * .mdecKOSU
             End If
-            If Exx = 0 Then
+            If intDKEIS_Flag = 0 Then
                 .mdecDKEIS = .mdecDKINS * .mdecKOSU
             End If
 
             '按分訂正
-            If S = 1 Then
-                If T = 0 Then
-                    .mdecURKEI = clsTAX1.GetPriceWithoutTax(.mdecURKEIS, .mdecTAXRATE, 2, mintHasu)
-                    T = 1
+            If intURKEIS_Flag = 1 Then
+                If intURKEI_Flag = 0 Then
+                    .mdecURKEI = objTAX.GetPriceWithoutTax(.mdecURKEIS, .mdecTAXRATE, 2, mintHasu)
+                    intURKEI_Flag = 1
                 End If
-                If r = 0 Then
+                If intUKEIS_Flag = 0 Then
                     .mdecUKEIS = .mdecURKEIS + .mdecNEBKS
-                    r = 1
+                    intUKEIS_Flag = 1
                 End If
             End If
-            If T = 1 Then
-                If S = 0 Then
-                    .mdecURKEIS = clsTAX1.GetPriceWithTax(.mdecURKEI, .mdecTAXRATE, 2, mintHasu)
-                    S = 1
+            If intURKEI_Flag = 1 Then
+                If intURKEIS_Flag = 0 Then
+                    .mdecURKEIS = objTAX.GetPriceWithTax(.mdecURKEI, .mdecTAXRATE, 2, mintHasu)
+                    intURKEIS_Flag = 1
                 End If
-                If Sxx = 0 Then
+                If intUKEI_Flag = 0 Then
                     .mdecUKEI = .mdecURKEI + .mdecNEBK
-                    Sxx = 1
+                    intUKEI_Flag = 1
                 End If
             End If
 
             ' Unit prices come from a known total first, then from the other tax form of the same
             ' price, and last from the product master read above.
-            If A1 = 0 Then
-                If Sxx = 1 Then
+            If intUKIN_Flag = 0 Then
+                If intUKEI_Flag = 1 Then
                     .mdecUKIN = .mdecUKEI / .mdecKOSU
-                    A1 = 1
+                    intUKIN_Flag = 1
 
-                ElseIf A0 = 1 Then
-                    .mdecUKIN = clsTAX1.GetPriceWithoutTax(.mdecUKINS, .mdecTAXRATE, 2, mintHasu)
-                    A1 = 1
+                ElseIf intUKINS_Flag = 1 Then
+                    .mdecUKIN = objTAX.GetPriceWithoutTax(.mdecUKINS, .mdecTAXRATE, 2, mintHasu)
+                    intUKIN_Flag = 1
 
                 Else
-                    .mdecUKIN = xUKIN
+                    .mdecUKIN = decSyohnUKIN
                 End If
             End If
 
-            If A0 = 0 Then
-                If r = 1 Then
+            If intUKINS_Flag = 0 Then
+                If intUKEIS_Flag = 1 Then
                     .mdecUKINS = .mdecUKEIS / .mdecKOSU
-                    A0 = 1
+                    intUKINS_Flag = 1
 
-                ElseIf A1 = 1 Then
-                    .mdecUKINS = clsTAX1.GetPriceWithTax(.mdecUKIN, .mdecTAXRATE, 2, mintHasu)
-                    A0 = 1
+                ElseIf intUKIN_Flag = 1 Then
+                    .mdecUKINS = objTAX.GetPriceWithTax(.mdecUKIN, .mdecTAXRATE, 2, mintHasu)
+                    intUKINS_Flag = 1
 
                 Else
-                    .mdecUKINS = xUKINS
+                    .mdecUKINS = decSyohnUKINS
                 End If
             End If
 
-            If T1 = 0 Then
+            If intURKIN_Flag = 0 Then
 
-                If T = 1 Then
+                If intURKEI_Flag = 1 Then
                     .mdecURKIN = .mdecURKEI / .mdecKOSU
-                    T1 = 1
+                    intURKIN_Flag = 1
 
-                ElseIf R1 = 1 Then
-                    .mdecURKIN = clsTAX1.GetPriceWithoutTax(.mdecURKINS, .mdecTAXRATE, 2, mintHasu)
-                    T1 = 1
+                ElseIf intURKINS_Flag = 1 Then
+                    .mdecURKIN = objTAX.GetPriceWithoutTax(.mdecURKINS, .mdecTAXRATE, 2, mintHasu)
+                    intURKIN_Flag = 1
                 Else
                     ' Sales prices with no source fall back to the list prices, including the
                     ' EffectiveTaxNo2 substitute.
-                    .mdecURKIN = xKIN
+                    .mdecURKIN = decSyohnUKIN
 
                 End If
             End If
 
-            If R1 = 0 Then
-                If S = 1 Then
+            If intURKINS_Flag = 0 Then
+                If intURKEIS_Flag = 1 Then
                     .mdecURKINS = .mdecURKEIS / .mdecKOSU
-                    R1 = 1
+                    intURKINS_Flag = 1
 
-                ElseIf T1 = 1 Then
-                    .mdecURKINS = clsTAX1.GetPriceWithTax(.mdecURKIN, .mdecTAXRATE, 2, mintHasu)
-                    R1 = 1
+                ElseIf intURKIN_Flag = 1 Then
+                    .mdecURKINS = objTAX.GetPriceWithTax(.mdecURKIN, .mdecTAXRATE, 2, mintHasu)
+                    intURKINS_Flag = 1
 
                 Else
-                    .mdecURKINS = xKINS
+                    .mdecURKINS = decSyohnUKINS
 
                 End If
             End If
 
             '入力された単価から計算された金額
-            If Sxx = 0 Then
+            If intUKEI_Flag = 0 Then
                 .mdecUKEI = .mdecUKIN * .mdecKOSU
             End If
 
-            If r = 0 Then
+            If intUKEIS_Flag = 0 Then
                 .mdecUKEIS = .mdecUKINS * .mdecKOSU
             End If
-            If T = 0 Then
+            If intURKEI_Flag = 0 Then
                 .mdecURKEI = .mdecURKIN * .mdecKOSU
             End If
 
-            If S = 0 Then
+            If intURKEIS_Flag = 0 Then
                 .mdecURKEIS = .mdecURKINS * .mdecKOSU
             End If
 
