@@ -26,8 +26,6 @@ Partial Public Class mFrmH0591MTA
         Dim strURTZ_MIX As String                           'ログ用
         Dim r As DataRow                                    'Urtzt101Rows用
 
-        Dim dr_urtzt() As Data = gudtURTZ     '売上登録ファイル
-
         'ログ用
         strURTZ_MIX = ""
 
@@ -45,7 +43,7 @@ Partial Public Class mFrmH0591MTA
         ' When KUBN is 2 and the quantity is positive, every payment amount below is negated. The
         ' header row's totals are never multiplied by this sign, and neither are the tax-rate
         ' rows.
-        If dr_urtzt(intLine).mintKUBN = 2 And dr_urtzt(intLine).mdecKOSU > 0 Then
+        If gudtURTZ(intLine).mintKUBN = 2 And gudtURTZ(intLine).mdecKOSU > 0 Then
             intSign = -1
         Else
             intSign = 1
@@ -54,24 +52,24 @@ Partial Public Class mFrmH0591MTA
         ' The header row is filled field by field rather than through SubURTZT_配列_Set2, because it
         ' takes the slip totals (gdecKOSU, gdecURKEIS, tax totals) instead of a single amount.
         gobjURTZ配列.TmintKAISYA(gintUrtzT_Co) = gintIni会社
-        gobjURTZ配列.TmintSDATE(gintUrtzT_Co) = dr_urtzt(intLine).mintSDATE
-        gobjURTZ配列.TmintTENPO(gintUrtzT_Co) = dr_urtzt(intLine).mintTENPO
-        gobjURTZ配列.TmintREGNO(gintUrtzT_Co) = dr_urtzt(intLine).mintREGNO
-        gobjURTZ配列.TmintKUBN(gintUrtzT_Co) = dr_urtzt(intLine).mintKUBN
-        gobjURTZ配列.TmlngKYAKU(gintUrtzT_Co) = dr_urtzt(intLine).mlngKYAKU
-        gobjURTZ配列.TmlngCCD(gintUrtzT_Co) = dr_urtzt(intLine).mlngCCD
-        gobjURTZ配列.TmintDDATE(gintUrtzT_Co) = dr_urtzt(intLine).mintDDATE
-        gobjURTZ配列.TmintDENP(gintUrtzT_Co) = dr_urtzt(intLine).mintDENP
+        gobjURTZ配列.TmintSDATE(gintUrtzT_Co) = gudtURTZ(intLine).mintSDATE
+        gobjURTZ配列.TmintTENPO(gintUrtzT_Co) = gudtURTZ(intLine).mintTENPO
+        gobjURTZ配列.TmintREGNO(gintUrtzT_Co) = gudtURTZ(intLine).mintREGNO
+        gobjURTZ配列.TmintKUBN(gintUrtzT_Co) = gudtURTZ(intLine).mintKUBN
+        gobjURTZ配列.TmlngKYAKU(gintUrtzT_Co) = gudtURTZ(intLine).mlngKYAKU
+        gobjURTZ配列.TmlngCCD(gintUrtzT_Co) = gudtURTZ(intLine).mlngCCD
+        gobjURTZ配列.TmintDDATE(gintUrtzT_Co) = gudtURTZ(intLine).mintDDATE
+        gobjURTZ配列.TmintDENP(gintUrtzT_Co) = gudtURTZ(intLine).mintDENP
         gobjURTZ配列.TmintGYO(gintUrtzT_Co) = intGyo
         ' When item flag 13 is 1, the staff code comes from the slip. Otherwise it comes from the
         ' header panel, and CLng throws if that text is not numeric.
         If gudt項目Data(13).intFlag = 1 Then
-            gobjURTZ配列.TmlngTANTO(gintUrtzT_Co) = dr_urtzt(intLine).mlngTANTO
+            gobjURTZ配列.TmlngTANTO(gintUrtzT_Co) = gudtURTZ(intLine).mlngTANTO
         Else
             gobjURTZ配列.TmlngTANTO(gintUrtzT_Co) = CLng(CntHP.mcntHP_NAME(8))      '担当者コード
         End If
-        gobjURTZ配列.TmintKYKSO(gintUrtzT_Co) = dr_urtzt(intLine).mintKYKSO
-        gobjURTZ配列.TmintUTIME(gintUrtzT_Co) = dr_urtzt(intLine).mintUTIME
+        gobjURTZ配列.TmintKYKSO(gintUrtzT_Co) = gudtURTZ(intLine).mintKYKSO
+        gobjURTZ配列.TmintUTIME(gintUrtzT_Co) = gudtURTZ(intLine).mintUTIME
         gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 0
         gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = 1
         gobjURTZ配列.TmDecDATA2(gintUrtzT_Co) = gdecKOSU
@@ -95,26 +93,26 @@ Partial Public Class mFrmH0591MTA
         intGyo = intGyo + 1
 
         '■■■■■■　Mod Start 消費税対応　■■■■■■■■■■■■■■■■■
-        decCreditKei = dr_urtzt(intLine).mdecKEI1 + _
-                    dr_urtzt(intLine).mdecKEI2 + _
-                    dr_urtzt(intLine).mdecKEI3 + _
-                    dr_urtzt(intLine).mdecKEI4 + _
-                    dr_urtzt(intLine).mdecKEI5 + _
-                    dr_urtzt(intLine).mdecKEI6 + _
-                    dr_urtzt(intLine).mdecKEI7 + _
-                    dr_urtzt(intLine).mdecKEI8 + _
-                    dr_urtzt(intLine).mdecKEI9 + _
-                    dr_urtzt(intLine).mdecKEI10 + _
-                    dr_urtzt(intLine).mdecKEI11 + _
-                    dr_urtzt(intLine).mdecKEI12 + _
-                    dr_urtzt(intLine).mdecKEI13 + _
-                    dr_urtzt(intLine).mdecKEI14 + _
-                    dr_urtzt(intLine).mdecKEI15 + _
-                    dr_urtzt(intLine).mdecKEI16 + _
-                    dr_urtzt(intLine).mdecKEI17 + _
-                    dr_urtzt(intLine).mdecKEI18 + _
-                    dr_urtzt(intLine).mdecKEI19 + _
-                    dr_urtzt(intLine).mdecKEI20
+        decCreditKei = gudtURTZ(intLine).mdecKEI1 + _
+                    gudtURTZ(intLine).mdecKEI2 + _
+                    gudtURTZ(intLine).mdecKEI3 + _
+                    gudtURTZ(intLine).mdecKEI4 + _
+                    gudtURTZ(intLine).mdecKEI5 + _
+                    gudtURTZ(intLine).mdecKEI6 + _
+                    gudtURTZ(intLine).mdecKEI7 + _
+                    gudtURTZ(intLine).mdecKEI8 + _
+                    gudtURTZ(intLine).mdecKEI9 + _
+                    gudtURTZ(intLine).mdecKEI10 + _
+                    gudtURTZ(intLine).mdecKEI11 + _
+                    gudtURTZ(intLine).mdecKEI12 + _
+                    gudtURTZ(intLine).mdecKEI13 + _
+                    gudtURTZ(intLine).mdecKEI14 + _
+                    gudtURTZ(intLine).mdecKEI15 + _
+                    gudtURTZ(intLine).mdecKEI16 + _
+                    gudtURTZ(intLine).mdecKEI17 + _
+                    gudtURTZ(intLine).mdecKEI18 + _
+                    gudtURTZ(intLine).mdecKEI19 + _
+                    gudtURTZ(intLine).mdecKEI20
 
         ' The sum is taken after the sign is applied. If the twenty payment amounts net to zero,
         ' only one payment row (DKUBN 1, amount gdecURKEIS) is written, even if some amounts are
@@ -139,12 +137,12 @@ Partial Public Class mFrmH0591MTA
         Else
 
             'URTZTのLoop1回目
-            If dr_urtzt(intLine).mdecKEI1 <> 0 Then
+            If gudtURTZ(intLine).mdecKEI1 <> 0 Then
                 SubURTZT_配列_Set1()
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 1
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI1 * intSign
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = gudtURTZ(intLine).mdecKEI1 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -154,16 +152,16 @@ Partial Public Class mFrmH0591MTA
             '----------------------------------------------
 
             'URTZTのLoop2回目
-            If dr_urtzt(intLine).mdecKEI2 <> 0 Then
+            If gudtURTZ(intLine).mdecKEI2 <> 0 Then
                 SubURTZT_配列_Set1()
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 2
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI2 * intSign
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = gudtURTZ(intLine).mdecKEI2 * intSign
                 ' Only the KEI2 row carries Credit_No and Credit_Kai, in DATA2 and DATA3. For
                 ' other payment rows these stay 0 from SubURTZT_配列_Set2.
-                gobjURTZ配列.TmDecDATA2(gintUrtzT_Co) = dr_urtzt(intLine).mintCredit_No
-                gobjURTZ配列.TmDecDATA3(gintUrtzT_Co) = dr_urtzt(intLine).mintCredit_Kai
+                gobjURTZ配列.TmDecDATA2(gintUrtzT_Co) = gudtURTZ(intLine).mintCredit_No
+                gobjURTZ配列.TmDecDATA3(gintUrtzT_Co) = gudtURTZ(intLine).mintCredit_Kai
 
                 intGyo = intGyo + 1
             End If
@@ -173,12 +171,12 @@ Partial Public Class mFrmH0591MTA
             '----------------------------------------------
 
             'URTZTのLoop3回目
-            If dr_urtzt(intLine).mdecKEI3 <> 0 Then
+            If gudtURTZ(intLine).mdecKEI3 <> 0 Then
                 SubURTZT_配列_Set1()
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 3
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI3 * intSign
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = gudtURTZ(intLine).mdecKEI3 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -188,12 +186,12 @@ Partial Public Class mFrmH0591MTA
             '----------------------------------------------
 
             'URTZTのLoop4回目
-            If dr_urtzt(intLine).mdecKEI4 <> 0 Then
+            If gudtURTZ(intLine).mdecKEI4 <> 0 Then
                 SubURTZT_配列_Set1()
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 4
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI4 * intSign
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = gudtURTZ(intLine).mdecKEI4 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -203,12 +201,12 @@ Partial Public Class mFrmH0591MTA
             '----------------------------------------------
 
             'URTZTのLoop5回目
-            If dr_urtzt(intLine).mdecKEI5 <> 0 Then
+            If gudtURTZ(intLine).mdecKEI5 <> 0 Then
                 SubURTZT_配列_Set1()
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 5
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI5 * intSign
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = gudtURTZ(intLine).mdecKEI5 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -218,12 +216,12 @@ Partial Public Class mFrmH0591MTA
             '----------------------------------------------
 
             'URTZTのLoop6回目
-            If dr_urtzt(intLine).mdecKEI6 <> 0 Then
+            If gudtURTZ(intLine).mdecKEI6 <> 0 Then
                 SubURTZT_配列_Set1()
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 6
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI6 * intSign
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = gudtURTZ(intLine).mdecKEI6 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -233,12 +231,12 @@ Partial Public Class mFrmH0591MTA
             '----------------------------------------------
 
             'URTZTのLoop7回目
-            If dr_urtzt(intLine).mdecKEI7 <> 0 Then
+            If gudtURTZ(intLine).mdecKEI7 <> 0 Then
                 SubURTZT_配列_Set1()
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 7
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI7 * intSign
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = gudtURTZ(intLine).mdecKEI7 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -248,12 +246,12 @@ Partial Public Class mFrmH0591MTA
             '----------------------------------------------
 
             'URTZTのLoop8回目
-            If dr_urtzt(intLine).mdecKEI8 <> 0 Then
+            If gudtURTZ(intLine).mdecKEI8 <> 0 Then
                 SubURTZT_配列_Set1()
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 8
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI8 * intSign
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = gudtURTZ(intLine).mdecKEI8 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -263,12 +261,12 @@ Partial Public Class mFrmH0591MTA
             '----------------------------------------------
 
             'URTZTのLoop9回目
-            If dr_urtzt(intLine).mdecKEI9 <> 0 Then
+            If gudtURTZ(intLine).mdecKEI9 <> 0 Then
                 SubURTZT_配列_Set1()
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 9
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI9 * intSign
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = gudtURTZ(intLine).mdecKEI9 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -278,12 +276,12 @@ Partial Public Class mFrmH0591MTA
             '----------------------------------------------
 
             'URTZTのLoop10回目
-            If dr_urtzt(intLine).mdecKEI10 <> 0 Then
+            If gudtURTZ(intLine).mdecKEI10 <> 0 Then
                 SubURTZT_配列_Set1()
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 10
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI10 * intSign
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = gudtURTZ(intLine).mdecKEI10 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -293,12 +291,12 @@ Partial Public Class mFrmH0591MTA
             '----------------------------------------------
 
             'URTZTのLoop11回目
-            If dr_urtzt(intLine).mdecKEI11 <> 0 Then
+            If gudtURTZ(intLine).mdecKEI11 <> 0 Then
                 SubURTZT_配列_Set1()
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 11
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI11 * intSign
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = gudtURTZ(intLine).mdecKEI11 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -308,12 +306,12 @@ Partial Public Class mFrmH0591MTA
             '----------------------------------------------
 
             'URTZTのLoop12回目
-            If dr_urtzt(intLine).mdecKEI12 <> 0 Then
+            If gudtURTZ(intLine).mdecKEI12 <> 0 Then
                 SubURTZT_配列_Set1()
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 12
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI12 * intSign
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = gudtURTZ(intLine).mdecKEI12 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -323,12 +321,12 @@ Partial Public Class mFrmH0591MTA
             '----------------------------------------------
 
             'URTZTのLoop13回目
-            If dr_urtzt(intLine).mdecKEI13 <> 0 Then
+            If gudtURTZ(intLine).mdecKEI13 <> 0 Then
                 SubURTZT_配列_Set1()
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 13
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI13 * intSign
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = gudtURTZ(intLine).mdecKEI13 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -338,12 +336,12 @@ Partial Public Class mFrmH0591MTA
             '----------------------------------------------
 
             'URTZTのLoop14回目
-            If dr_urtzt(intLine).mdecKEI14 <> 0 Then
+            If gudtURTZ(intLine).mdecKEI14 <> 0 Then
                 SubURTZT_配列_Set1()
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 14
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI14 * intSign
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = gudtURTZ(intLine).mdecKEI14 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -353,12 +351,12 @@ Partial Public Class mFrmH0591MTA
             '----------------------------------------------
 
             'URTZTのLoop15回目
-            If dr_urtzt(intLine).mdecKEI15 <> 0 Then
+            If gudtURTZ(intLine).mdecKEI15 <> 0 Then
                 SubURTZT_配列_Set1()
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 15
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI15 * intSign
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = gudtURTZ(intLine).mdecKEI15 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -368,12 +366,12 @@ Partial Public Class mFrmH0591MTA
             '----------------------------------------------
 
             'URTZTのLoop16回目
-            If dr_urtzt(intLine).mdecKEI16 <> 0 Then
+            If gudtURTZ(intLine).mdecKEI16 <> 0 Then
                 SubURTZT_配列_Set1()
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 16
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI16 * intSign
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = gudtURTZ(intLine).mdecKEI16 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -383,12 +381,12 @@ Partial Public Class mFrmH0591MTA
             '----------------------------------------------
 
             'URTZTのLoop17回目
-            If dr_urtzt(intLine).mdecKEI17 <> 0 Then
+            If gudtURTZ(intLine).mdecKEI17 <> 0 Then
                 SubURTZT_配列_Set1()
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 17
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI17 * intSign
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = gudtURTZ(intLine).mdecKEI17 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -398,12 +396,12 @@ Partial Public Class mFrmH0591MTA
             '----------------------------------------------
 
             'URTZTのLoop18回目
-            If dr_urtzt(intLine).mdecKEI18 <> 0 Then
+            If gudtURTZ(intLine).mdecKEI18 <> 0 Then
                 SubURTZT_配列_Set1()
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 18
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI18 * intSign
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = gudtURTZ(intLine).mdecKEI18 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -413,12 +411,12 @@ Partial Public Class mFrmH0591MTA
             '----------------------------------------------
 
             'URTZTのLoop19回目
-            If dr_urtzt(intLine).mdecKEI19 <> 0 Then
+            If gudtURTZ(intLine).mdecKEI19 <> 0 Then
                 SubURTZT_配列_Set1()
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 19
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI19 * intSign
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = gudtURTZ(intLine).mdecKEI19 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -428,12 +426,12 @@ Partial Public Class mFrmH0591MTA
             '----------------------------------------------
 
             'URTZTのLoop20回目
-            If dr_urtzt(intLine).mdecKEI20 <> 0 Then
+            If gudtURTZ(intLine).mdecKEI20 <> 0 Then
                 SubURTZT_配列_Set1()
                 SubURTZT_配列_Set2(intLine, intGyo)
 
                 gobjURTZ配列.TmintDKUBN(gintUrtzT_Co) = 20
-                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = dr_urtzt(intLine).mdecKEI20 * intSign
+                gobjURTZ配列.TmDecDATA1(gintUrtzT_Co) = gudtURTZ(intLine).mdecKEI20 * intSign
 
                 intGyo = intGyo + 1
             End If
@@ -460,11 +458,11 @@ Partial Public Class mFrmH0591MTA
 
         ' The "#0" format always prints at least one digit, so a zero field still shows as 0 in
         ' the log.
-        strURTZ_MIX = strURTZ_MIX & "処理日付:" & Format(dr_urtzt(intLine).mintSDATE, "#0") & ","
-        strURTZ_MIX = strURTZ_MIX & "店舗:" & Format(dr_urtzt(intLine).mintTENPO, "#0") & ","
-        strURTZ_MIX = strURTZ_MIX & "レジ番号:" & Format(dr_urtzt(intLine).mintREGNO, "#0") & ","
-        strURTZ_MIX = strURTZ_MIX & "区分:" & Format(dr_urtzt(intLine).mintKUBN, "#0") & ","
-        strURTZ_MIX = strURTZ_MIX & "伝票番号:" & Format(dr_urtzt(intLine).mintDENP, "#0") & ","
+        strURTZ_MIX = strURTZ_MIX & "処理日付:" & Format(gudtURTZ(intLine).mintSDATE, "#0") & ","
+        strURTZ_MIX = strURTZ_MIX & "店舗:" & Format(gudtURTZ(intLine).mintTENPO, "#0") & ","
+        strURTZ_MIX = strURTZ_MIX & "レジ番号:" & Format(gudtURTZ(intLine).mintREGNO, "#0") & ","
+        strURTZ_MIX = strURTZ_MIX & "区分:" & Format(gudtURTZ(intLine).mintKUBN, "#0") & ","
+        strURTZ_MIX = strURTZ_MIX & "伝票番号:" & Format(gudtURTZ(intLine).mintDENP, "#0") & ","
         ' The prefix is added last, after all fields are appended.
         strURTZ_MIX = "売上登録," & strURTZ_MIX
         ' One log line is written per slip, only after all of its rows are in the array.
@@ -499,28 +497,25 @@ Partial Public Class mFrmH0591MTA
     '　URTZT 配列Set２
     '****************************************
     Private Sub SubURTZT_配列_Set2(ByVal intLine As Integer, ByVal intGyo As Integer)
-        ' This refers to the same slip array as the caller, and intLine selects the slip.
-        Dim dr_urtzt() As Data = gudtURTZ     '売上登録ファイル
-
 
         With gobjURTZ配列
             .TmintKAISYA(gintUrtzT_Co) = gintIni会社
-            .TmintSDATE(gintUrtzT_Co) = dr_urtzt(intLine).mintSDATE
-            .TmintTENPO(gintUrtzT_Co) = dr_urtzt(intLine).mintTENPO
-            .TmintREGNO(gintUrtzT_Co) = dr_urtzt(intLine).mintREGNO
-            .TmintKUBN(gintUrtzT_Co) = dr_urtzt(intLine).mintKUBN
-            .TmlngKYAKU(gintUrtzT_Co) = dr_urtzt(intLine).mlngKYAKU
-            .TmlngCCD(gintUrtzT_Co) = dr_urtzt(intLine).mlngCCD
-            .TmintDDATE(gintUrtzT_Co) = dr_urtzt(intLine).mintDDATE
-            .TmintDENP(gintUrtzT_Co) = dr_urtzt(intLine).mintDENP
+            .TmintSDATE(gintUrtzT_Co) = gudtURTZ(intLine).mintSDATE
+            .TmintTENPO(gintUrtzT_Co) = gudtURTZ(intLine).mintTENPO
+            .TmintREGNO(gintUrtzT_Co) = gudtURTZ(intLine).mintREGNO
+            .TmintKUBN(gintUrtzT_Co) = gudtURTZ(intLine).mintKUBN
+            .TmlngKYAKU(gintUrtzT_Co) = gudtURTZ(intLine).mlngKYAKU
+            .TmlngCCD(gintUrtzT_Co) = gudtURTZ(intLine).mlngCCD
+            .TmintDDATE(gintUrtzT_Co) = gudtURTZ(intLine).mintDDATE
+            .TmintDENP(gintUrtzT_Co) = gudtURTZ(intLine).mintDENP
             .TmintGYO(gintUrtzT_Co) = intGyo
             If gudt項目Data(13).intFlag = 1 Then
-                .TmlngTANTO(gintUrtzT_Co) = dr_urtzt(intLine).mlngTANTO
+                .TmlngTANTO(gintUrtzT_Co) = gudtURTZ(intLine).mlngTANTO
             Else
                 .TmlngTANTO(gintUrtzT_Co) = CLng(CntHP.mcntHP_NAME(8))      '担当者コード
             End If
-            .TmintKYKSO(gintUrtzT_Co) = dr_urtzt(intLine).mintKYKSO
-            .TmintUTIME(gintUrtzT_Co) = dr_urtzt(intLine).mintUTIME
+            .TmintKYKSO(gintUrtzT_Co) = gudtURTZ(intLine).mintKYKSO
+            .TmintUTIME(gintUrtzT_Co) = gudtURTZ(intLine).mintUTIME
             ' These are defaults for a payment row. Callers overwrite DKUBN and DATA1 after this
             ' call.
             .TmintDKUBN(gintUrtzT_Co) = 1
