@@ -322,7 +322,7 @@ Partial Public Class mFrmH0591MTA
         If intnumeric = 0 Then
             ' Text length is measured in Shift_JIS bytes, so full-width characters count as two.
             ' With intByte 10, at most 5 full-width characters fit.
-            If System.Text.Encoding.GetEncoding("Shift_JIS").GetByteCount(strData) > intByte Then
+            If Shift_JIS.GetByteCount(strData) > intByte Then
                 FncByte_check = False
             End If
         Else

@@ -178,8 +178,8 @@ Partial Public Class mFrmH0591MTA
         ' back.
         If e.KeyCode = Keys.ShiftKey Then
             CntFP.cntsubFP_Disp(2)
-        ElseIf e.KeyCode >= 112 And e.KeyCode <= 135 Then
-            CntFP.cntFkey_Down_Chk(e.KeyCode - 111)
+        ElseIf e.KeyCode >= Keys.F1 And e.KeyCode <= Keys.F24 Then
+            CntFP.cntFkey_Down_Chk(e.KeyCode - Keys.F1 + 1)
         ElseIf e.KeyCode = Keys.Home Then
         End If
     End Sub
